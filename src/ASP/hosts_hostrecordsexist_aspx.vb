@@ -14,6 +14,7 @@ Namespace ASP
     ''' </summary>
     Public Class hosts_hostrecordsexist_aspx
         Inherits Global.hosts_hostrecordsexist
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These three are shared by all instances. The first constructor fills them, and every
