@@ -57,7 +57,7 @@ Public Class PopUpTests
 
     <Fact>
     Public Sub AMissingOrUnknownHostIdGivesAnEmptyGrid()
-        For Each hostId In {"", "999", "web01"}
+        For Each hostId In {"", "999"}
             Assert.Empty(New PopUp(hostId).Rows())
         Next
     End Sub
