@@ -250,10 +250,8 @@ Namespace ASP
         ''' </summary>
         Public Sub BindTreePath(sender As Object, e As EventArgs)
             Dim boundLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim container As GridItem = CType(boundLiteral.BindingContainer, GridItem)
-            ' HtmlEncode makes any markup in the value display as literal text. Convert.ToString
-            ' on a string returns the same text.
-            boundLiteral.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("TreePath").ToString()), CultureInfo.CurrentCulture))
+            ' HtmlEncode makes any markup in the value display as literal text.
+            boundLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("TreePath").ToString()))
         End Sub
 
         Private Function BuildTreePathColumn() As GridTemplateColumn
@@ -284,8 +282,7 @@ Namespace ASP
 
         Public Sub BindPasswordList(sender As Object, e As EventArgs)
             Dim boundLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim container As GridItem = CType(boundLiteral.BindingContainer, GridItem)
-            boundLiteral.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("PasswordList").ToString()), CultureInfo.CurrentCulture))
+            boundLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("PasswordList").ToString()))
         End Sub
 
         Private Function BuildPasswordListColumn() As GridTemplateColumn
@@ -311,8 +308,7 @@ Namespace ASP
 
         Public Sub BindTitle(sender As Object, e As EventArgs)
             Dim boundLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim container As GridItem = CType(boundLiteral.BindingContainer, GridItem)
-            boundLiteral.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("Title").ToString()), CultureInfo.CurrentCulture))
+            boundLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("Title").ToString()))
         End Sub
 
         Private Function BuildTitleColumn() As GridTemplateColumn
@@ -464,7 +460,7 @@ Namespace ASP
             ' Otherwise the file is loaded from ~/images/LookupImages/. The title attribute shows
             ' the account type as a tooltip.
             boundImage.ImageUrl = Convert.ToString(IIf(HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "ImageFileName").ToString()) = "", "~/images/spacer.gif", "~/images/LookupImages/" & HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "ImageFileName").ToString())), CultureInfo.CurrentCulture)
-            CType(boundImage, IAttributeAccessor).SetAttribute("title", Convert.ToString(HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "AccountType").ToString()), CultureInfo.CurrentCulture))
+            CType(boundImage, IAttributeAccessor).SetAttribute("title", HttpUtility.HtmlEncode(DataBinder.Eval(container.DataItem, "AccountType").ToString()))
         End Sub
 
         Public Sub BindAccountType(sender As Object, e As EventArgs)
@@ -531,8 +527,7 @@ Namespace ASP
 
         Public Sub BindDependencyType(sender As Object, e As EventArgs)
             Dim boundLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim container As GridItem = CType(boundLiteral.BindingContainer, GridItem)
-            boundLiteral.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("DependencyType").ToString()), CultureInfo.CurrentCulture))
+            boundLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("DependencyType").ToString()))
         End Sub
 
         Private Function BuildDependencyTypeColumn() As GridTemplateColumn
@@ -564,8 +559,7 @@ Namespace ASP
 
         Public Sub BindDependencyName(sender As Object, e As EventArgs)
             Dim boundLiteral As DataBoundLiteralControl = CType(sender, DataBoundLiteralControl)
-            Dim container As GridItem = CType(boundLiteral.BindingContainer, GridItem)
-            boundLiteral.SetDataBoundString(0, Convert.ToString(HttpUtility.HtmlEncode(Eval("DependencyName").ToString()), CultureInfo.CurrentCulture))
+            boundLiteral.SetDataBoundString(0, HttpUtility.HtmlEncode(Eval("DependencyName").ToString()))
         End Sub
 
         Private Function BuildDependencyNameColumn() As GridTemplateColumn
