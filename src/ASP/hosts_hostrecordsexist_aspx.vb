@@ -22,7 +22,7 @@ Namespace ASP
         ''' </summary>
         Private Shared initialized As Boolean
         Private Shared stringResource As Object
-        Private Shared fileDependencies As Object
+        Private Shared wrappedFileDependencies As Object
 
         Public Sub New()
             Me.AppRelativeVirtualPath = "~/hosts/hostrecordsexist.aspx"
@@ -35,7 +35,7 @@ Namespace ASP
                 Dim dependencies(1) As String
                 dependencies(0) = "~/hosts/hostrecordsexist.aspx"
                 dependencies(1) = "~/hosts/hostrecordsexist.aspx.vb"
-                fileDependencies = GetWrappedFileDependencies(dependencies)
+                wrappedFileDependencies = GetWrappedFileDependencies(dependencies)
                 initialized = True
             End If
             ' ScriptTimeout is in seconds, so 30000000 is about 347 days (30000000 / 86400).
@@ -843,7 +843,7 @@ Namespace ASP
             ' RenderSkinCodeBlock later reads slices of this resource when it renders.
             Me.SetStringResourcePointer(stringResource, 0)
             BuildControlTree(Me)
-            AddWrappedFileDependencies(fileDependencies)
+            AddWrappedFileDependencies(wrappedFileDependencies)
             ValidateRequestMode = System.Web.UI.ValidateRequestMode.Disabled
         End Sub
 
